@@ -1,0 +1,3 @@
+Public Class ConfigFile
+	Public ReadOnly Property ConfigSettings As New List(Of ConfigSetting)
+End Class
